@@ -17,6 +17,11 @@ Partial Public Class BSpline
             m_Kvalue = Value
         End Set
     End Property
+    Public Sub AddKnot(ByVal p As PointR)
+        ReDim Preserve m_Knots(m_Count)
+        m_Knots(m_Count) = p
+        m_Count = m_Count + 1
+    End Sub
     Public Sub DeleteKnot(ByVal pos As Integer)
         Dim i As Integer
 
@@ -105,6 +110,25 @@ Partial Public Class BSpline
                 m_T = m_T + m_Delta
                 m_Current = m_Current + 1
             End If
+        End Function
+
+        ''' <summary>
+        ''' The curve's coordinates at t: each control point weighted by its basis function.
+        ''' </summary>
+        Private Function x(ByVal t As Double) As Double
+            Dim i As Integer
+
+            For i = 0 To m_Count - 1
+                x = x + Blend(i, m_Kvalue, t) * m_BSpline(i).X
+            Next i
+        End Function
+
+        Private Function y(ByVal t As Double) As Double
+            Dim i As Integer
+
+            For i = 0 To m_Count - 1
+                y = y + Blend(i, m_Kvalue, t) * m_BSpline(i).Y
+            Next i
         End Function
 
         ''' <summary>

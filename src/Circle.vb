@@ -7,6 +7,10 @@ Public Class Circle
         Me.Radius = radius
     End Sub
 
+    Public Sub New(ByVal x As Double, ByVal y As Double, ByVal radius As Double)
+        Me.New(New PointR(x, y), radius)
+    End Sub
+
     ''' <summary>
     ''' The radius becomes the distance from center to the given point.
     ''' </summary>

@@ -5,6 +5,12 @@ Partial Public Class CubicSpline
     Private m_Knots() As PointR
     Private m_Count As Integer = 0
 
+    Public Sub AddKnot(ByVal p As PointR)
+        ReDim Preserve m_Knots(m_Count)
+        m_Knots(m_Count) = p
+        m_Count = m_Count + 1
+    End Sub
+
     Public Sub DeleteKnot(ByVal pos As Integer)
         Dim i As Integer
 
@@ -79,6 +85,40 @@ Partial Public Class CubicSpline
 
             End If
         End Sub
+
+        Public Sub Reset()
+            Dim i As Integer
+
+            m_Count = m_CubicSpline.Count
+            ReDim m_Fx(m_Count - 1), m_Bx(m_Count - 1), m_Cx(m_Count - 1), m_Dx(m_Count - 1)
+            ReDim m_Fy(m_Count - 1), m_By(m_Count - 1), m_Cy(m_Count - 1), m_Dy(m_Count - 1)
+            For i = 0 To m_Count - 1
+                m_Fx(i) = m_CubicSpline(i).X
+                m_Fy(i) = m_CubicSpline(i).Y
+            Next i
+            Coef(m_Fx, m_Count, m_Bx, m_Cx, m_Dx)
+            Coef(m_Fy, m_Count, m_By, m_Cy, m_Dy)
+            ' Count - 1 segments are stepped evenly, so the last point falls on the last knot.
+            m_Delta = (m_Count - 1) / (m_Points - 1)
+            m_K = 0
+            m_U = 0
+            m_Current = 0
+        End Sub
+
+        Public Function GetPoint() As PointR
+            Dim s As Double
+
+            If m_Current < m_Points Then
+                ' Segment k at u in 0..1; the last point is segment Count - 2 at u = 1.
+                s = m_Current * m_Delta
+                m_K = Math.Min(Int(s), m_Count - 2)
+                m_U = s - m_K
+                GetPoint = New PointR( _
+                    m_Fx(m_K) + m_U * (m_Bx(m_K) + m_U * (m_Cx(m_K) + m_U * m_Dx(m_K))), _
+                    m_Fy(m_K) + m_U * (m_By(m_K) + m_U * (m_Cy(m_K) + m_U * m_Dy(m_K))))
+                m_Current = m_Current + 1
+            End If
+        End Function
 
         ''' <summary>
         ''' Solves for spline coefficients on unit spacing, one segment per index. The arrays must

@@ -117,6 +117,14 @@ Partial Public Structure RectangleF
         Me.SizeAbout(p, pos)
     End Sub
 
+    '' <summary>The rectangle resized while the point at pos stays where it was</summary>
+    Public Sub SizeAbout(ByVal size As PointF, ByVal pos As RectangleF.Position)
+        Dim p As PointF = Me.PointAt(pos)
+        Me.Corner.X = Me.Origin.X + size.X
+        Me.Corner.Y = Me.Origin.Y + size.Y
+        Me.MoveTo(p, pos)
+    End Sub
+
     '' <summary>The rectangle translated to a point</summary>
     Public Sub MoveTo(ByVal p As PointF, ByVal pos As RectangleF.Position)
         ' The size is read before Origin moves, so the rectangle keeps its size; Corner is

@@ -112,6 +112,15 @@ Partial Public Structure RectangleR
         Dim pSize As PointR = New PointR(XSize * pScale.X, YSize * pScale.Y)
         SizeAbout(pSize, pos)
     End Sub
+    ''' <summary>
+    ''' Gives the rectangle that size while the point at pos stays where it was.
+    ''' </summary>
+    Public Sub SizeAbout(ByVal size As PointR, ByVal pos As Position)
+        Dim p As PointR = PointAt(pos)
+        Corner.X = Origin.X + size.X
+        Corner.Y = Origin.Y + size.Y
+        MoveTo(p, pos)
+    End Sub
 #Region "move and enclose"
     Public Sub MoveTo(ByVal p As PointR, ByVal pos As Position)
         ' Sizes are read before Origin changes, because XSize and YSize are computed from Origin
