@@ -44,7 +44,7 @@ Public Structure LineF
     End Function
 
     Public Function Parallel(ByVal p As PointF) As LineF
-        Return New LineF(-A, -B, -(A * p.X + B * p.Y))
+        Return New LineF(-A, -B, (A * p.X + B * p.Y))
 
     End Function
 

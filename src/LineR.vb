@@ -51,7 +51,7 @@ Public Structure LineR
 
     ''' <summary>Parallel to the line including the point</summary>
     Public Function Parallel(ByVal p As PointR) As LineR
-        Return New LineR(-Me.A, -Me.B, -Me.A * p.X - Me.B * p.Y)
+        Return New LineR(-Me.A, -Me.B, Me.A * p.X + Me.B * p.Y)
     End Function
 
     ''' <summary>Hyper distance of point from the line</summary>
