@@ -33,7 +33,7 @@ Public Class Circle
     End Function
 
     Public Overloads Overrides Function ToString() As String
-        Return ("not implemented yet")
+        Return "Center=" & Center.ToString & ", Radius=" & Radius.ToString
     End Function
 
     Public Sub MoveTo(ByVal center As PointR)

@@ -16,7 +16,7 @@ Public Structure VectorF
         Return True
     End Function
     Public Overrides Function ToString() As String
-        Return "not implemented yet"
+        Return "Tail=" & Tail.ToString & ", Head=" & Head.ToString
     End Function
 #Region "size and angle"
     Public Property Size() As Single

@@ -16,7 +16,7 @@ Public Structure VectorI
         Return True
     End Function
     Public Overrides Function ToString() As String
-        Return "not implemented yet"
+        Return "Tail=" & Tail.ToString & ", Head=" & Head.ToString
     End Function
     Public ReadOnly Property Delta() As PointI
         Get
