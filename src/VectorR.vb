@@ -134,4 +134,17 @@ Public Structure VectorR
         m_Shaft = shaft
         m_Wing = wing
     End Sub
+    ''' <summary>
+    ''' Arrow-head outline at Head: Head, the first wing tip, the point on the shaft, the second
+    ''' wing tip. The wings lie Wing from Head, back toward Tail turned by +angle and -angle.
+    ''' </summary>
+    Public Function ArrowHead() As PointR()
+        Dim u As PointR = Delta
+        ' unit direction from Head back toward Tail
+        u.Scale(-1 / Size)
+        Return New PointR() {Head, _
+            New PointR(Head.X + m_Wing * (u.X * m_CosAngle - u.Y * m_SinAngle), Head.Y + m_Wing * (u.X * m_SinAngle + u.Y * m_CosAngle)), _
+            New PointR(Head.X + m_Shaft * u.X, Head.Y + m_Shaft * u.Y), _
+            New PointR(Head.X + m_Wing * (u.X * m_CosAngle + u.Y * m_SinAngle), Head.Y + m_Wing * (u.Y * m_CosAngle - u.X * m_SinAngle))}
+    End Function
 End Structure
