@@ -234,8 +234,7 @@ Partial Public Structure RectangleF
             If c1 <> 0 Then
                 Me.Divide(p1, p2, c1)
                 c1 = Me.Code(p1)    'ReCode p1
-            End If
-            If c2 <> 0 Then
+            ElseIf c2 <> 0 Then
                 Me.Divide(p2, p1, c2)
                 c2 = Me.Code(p2)    'ReCode p2
             End If

@@ -214,8 +214,7 @@ Partial Public Structure RectangleR
             If code1 <> 0 Then
                 Divide(p1, p2, code1)
                 code1 = Code(p1)
-            End If
-            If code2 <> 0 Then
+            ElseIf code2 <> 0 Then
                 Divide(p2, p1, code2)
                 code2 = Code(p2)
             End If
