@@ -49,13 +49,13 @@ Public Class HypocycloidParallel
 
     Public ReadOnly Property OuterRadius() As Double
         Get
-            Return m_T1 + m_Offset
+            Return Math.Abs(m_T1) + m_Offset
         End Get
     End Property
 
     Public ReadOnly Property InnerRadius() As Double
         Get
-            Return m_T1 - m_Offset
+            Return Math.Abs(m_T1) - m_Offset
         End Get
     End Property
 

@@ -27,13 +27,13 @@ Public Class Triangle
         End Get
     End Property
     Public Function AngleA() As Double
-        Return Math.Abs(VectorAB.Angle - VectorAC.Angle)
+        Return Math.Abs(Math.IEEERemainder(VectorAB.Angle - VectorAC.Angle, 2 * Math.PI))
     End Function
     Public Function AngleB() As Double
-        Return Math.Abs(VectorBA.Angle - VectorBC.Angle)
+        Return Math.Abs(Math.IEEERemainder(VectorBA.Angle - VectorBC.Angle, 2 * Math.PI))
     End Function
     Public Function AngleC() As Double
-        Return Math.Abs(VectorCB.Angle - VectorCA.Angle)
+        Return Math.Abs(Math.IEEERemainder(VectorCB.Angle - VectorCA.Angle, 2 * Math.PI))
     End Function
     Public Function SideA() As LineR
         Return New LineR(m_B, m_C)

@@ -34,6 +34,10 @@ Public Class CurveTests
         Near(curve(4), 3.75, 0)
         curve = hypoK.GenerateCurve(5)
         Near(curve(4), curve(0).X, curve(0).Y)
+        ' More revolutions than cusps: the radii use the size of the path radius, as Hypocycloid's do.
+        hypoK = New HypocycloidParallel(2, 5, 0.1, 1)
+        Assert.Equal(3.5, hypoK.OuterRadius, 12)
+        Assert.Equal(2.5, hypoK.InnerRadius, 12)
     End Sub
 
     Private Sub OffsetAlongNormal(ByVal p As PointR, ByVal ahead As PointR, ByVal shifted As PointR, ByVal k As Double)

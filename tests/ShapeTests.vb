@@ -92,5 +92,12 @@ Public Class ShapeTests
         Assert.Equal(2.0, t.EscribedCircleB.Radius, 12)
         Assert.Equal(3.0, t.EscribedCircleC.Radius, 12)
         Near(t.Clone.VertexC, 0, 3)
+        ' Sides either side of the negative x axis: the angle is still the inner one.
+        Dim o As New PointR(0, 0), u As New PointR(-4, 1), d As New PointR(-4, -1)
+        t = New Triangle(o, u, d)
+        Assert.Equal(2 * Math.Atan(0.25), t.AngleA, 12)
+        Assert.Equal(Math.PI, t.AngleA + t.AngleB + t.AngleC, 12)
+        Assert.Equal(2 * Math.Atan(0.25), New Triangle(u, o, d).AngleB, 12)
+        Assert.Equal(2 * Math.Atan(0.25), New Triangle(u, d, o).AngleC, 12)
     End Sub
 End Class
