@@ -116,7 +116,7 @@ Public Structure VectorF
     ''' <summary>
     ''' These fields are Shared, so one SetArrowAttributes call applies to every VectorF.
     ''' </summary>
-    Private Shared m_CosAngle As Single
+    Private Shared m_CosAngle As Single = 1
     Private Shared m_SinAngle As Single
     Private Shared m_Shaft As Single
     Private Shared m_Wing As Single

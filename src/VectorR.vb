@@ -116,7 +116,7 @@ Public Structure VectorR
     ''' <summary>
     ''' These fields are Shared, so one SetArrowAttributes call applies to every VectorR.
     ''' </summary>
-    Private Shared m_CosAngle As Double
+    Private Shared m_CosAngle As Double = 1
     Private Shared m_SinAngle As Double
     Private Shared m_Shaft As Double
     Private Shared m_Wing As Double

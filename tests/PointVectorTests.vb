@@ -97,6 +97,11 @@ Public Class PointVectorTests
 
     <Fact>
     Public Sub ArrowHeadUsesTheLastAttributesSet()
+        ' Angle 0 as the very first attributes: both wings lie on the shaft, Wing back from Head.
+        VectorR.SetArrowAttributes(0, 3, 4)
+        VectorF.SetArrowAttributes(0, 3, 4)
+        Near(New VectorR(New PointR(0, 0), New PointR(10, 0)).ArrowHead(1), 6, 0)
+        Near(New VectorF(New PointF(0, 0), New PointF(0, 10)).ArrowHead(3), 0, 6)
         VectorR.SetArrowAttributes(Math.PI / 6, 3, 4)
         VectorF.SetArrowAttributes(CSng(Math.PI / 6), 3, 4)
         Dim right = New VectorR(New PointR(0, 0), New PointR(10, 0)).ArrowHead
