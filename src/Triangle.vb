@@ -167,17 +167,17 @@ Public Class Triangle
     ''' </summary>
     Public Function InCenterProjectedOnSideA() As PointR
         Dim p As PointR = InCenter()
-        If p.X = Double.NaN Then Return New PointR(Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New PointR(Double.NaN, Double.NaN)
         Return SideA.Projection(p)
     End Function
     Public Function InCenterProjectedOnSideB() As PointR
         Dim p As PointR = InCenter()
-        If p.X = Double.NaN Then Return New PointR(Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New PointR(Double.NaN, Double.NaN)
         Return SideB.Projection(p)
     End Function
     Public Function InCenterProjectedOnSideC() As PointR
         Dim p As PointR = InCenter()
-        If p.X = Double.NaN Then Return New PointR(Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New PointR(Double.NaN, Double.NaN)
         Return SideC.Projection(p)
     End Function
     ''' <summary>
@@ -218,30 +218,30 @@ Public Class Triangle
     End Function
     Public Function CircumCircle() As Circle
         Dim p As PointR = CircumCenter()
-        If p.X = Double.NaN Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
         Return New Circle(p, m_A)
     End Function
     Public Function EscribedCircleA() As Circle
         Dim p As PointR = EscribedCircleACenter()
-        If p.X = Double.NaN Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
         Dim l As LineR = SideA()
         Return New Circle(p, l.Normal(p).Intersection(l))
     End Function
     Public Function EscribedCircleB() As Circle
         Dim p As PointR = EscribedCircleBCenter()
-        If p.X = Double.NaN Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
         Dim l As LineR = SideB()
         Return New Circle(p, l.Normal(p).Intersection(l))
     End Function
     Public Function EscribedCircleC() As Circle
         Dim p As PointR = EscribedCircleCCenter()
-        If p.X = Double.NaN Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
         Dim l As LineR = SideC()
         Return New Circle(p, l.Normal(p).Intersection(l))
     End Function
     Public Function InCircle() As Circle
         Dim p As PointR = InCenter()
-        If p.X = Double.NaN Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
+        If Double.IsNaN(p.X) Then Return New Circle(Double.NaN, Double.NaN, Double.NaN)
         ' The incircle is built through its tangency point on side A.
         Return New Circle(p, SideA.Projection(p))
     End Function
