@@ -14,9 +14,9 @@ Public Class Circle
     ''' <summary>
     ''' The radius becomes the distance from center to the given point.
     ''' </summary>
-    Public Sub New(ByVal center As PointR, ByVal pointOnircle As PointR)
+    Public Sub New(ByVal center As PointR, ByVal pointOnCircle As PointR)
         Me.Center = center
-        Me.Radius = Me.Center.DistanceTo(pointOnircle)
+        Me.Radius = Me.Center.DistanceTo(pointOnCircle)
     End Sub
 
     Public Function Clone() As Circle

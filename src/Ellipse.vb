@@ -41,14 +41,14 @@ Public Class Ellipse
     Public ReadOnly Property LinearEccentricity() As Double
         Get
             Dim answer As Double
-            Dim a2 As Double
-            Dim b2 As Double
+            Dim a As Double
+            Dim b As Double
 
 
-            a2 = MajorAxis()
-            b2 = MinorAxis()
+            a = MajorAxis()
+            b = MinorAxis()
             ' This is the distance from center to each focus. Semi-axes 5 and 3 give 4.
-            answer = Math.Sqrt(a2 * a2 - b2 * b2)
+            answer = Math.Sqrt(a * a - b * b)
             Return answer
         End Get
     End Property

@@ -147,14 +147,14 @@ Public Structure LineR
 
     ''' <summary>Transform line by rotation about origin</summary>
     Public Sub Rotate(ByVal angle As Double)
-        Dim x As Double
-        Dim s As Double = System.Math.Cos(angle)
+        Dim newA As Double
+        Dim cosA As Double = System.Math.Cos(angle)
         Dim sinA As Double = System.Math.Sin(angle)
         ' Rotates the normal (A, B). C stays the same because rotation about the origin keeps
         ' the line's distance from it.
-        x = Me.A * s - Me.B * sinA
-        Me.B = Me.A * sinA + Me.B * s
-        Me.A = x
+        newA = Me.A * cosA - Me.B * sinA
+        Me.B = Me.A * sinA + Me.B * cosA
+        Me.A = newA
     End Sub
 #End Region
 

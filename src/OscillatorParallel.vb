@@ -77,14 +77,14 @@ Public Class OscillatorParallel
         C = Me.m_Amplitude.X * Me.m_Frequency.X * A
         D = Me.m_Amplitude.Y * Me.m_Frequency.Y * B
         'Set hypotenuse displacement
-        Dim HypotInv As Double = System.Math.Sqrt(C * C + D * D)
+        Dim Hypot As Double = System.Math.Sqrt(C * C + D * D)
         ' At a stationary point the tangent has no direction, so no offset is applied and the
         ' curve point itself is returned.
-        If HypotInv = 0.0 Then Return New PointR(E, F)
+        If Hypot = 0.0 Then Return New PointR(E, F)
         ' (D, -C) divided by the length is the unit normal, the tangent turned a quarter turn
         ' clockwise, so the point sits at distance |K| from the curve. A tangent of (1,0) with
         ' K=2 gives an offset of (0,-2).
-        Return New PointR(E + Me.m_K * D / HypotInv, F - Me.m_K * C / HypotInv)
+        Return New PointR(E + Me.m_K * D / Hypot, F - Me.m_K * C / Hypot)
     End Function
 
     ''' <summary>Create array of points representing the parametric curve</summary>

@@ -74,14 +74,13 @@ Public Structure PointF
     ''' <summary The point rotated about the origin</summary>
     Public Sub Rotate(ByVal angle As Single)
         Dim newX As Single
-        ' The local named sin holds the cosine and cos holds the sine. Together they give a
-        ' counterclockwise rotation: (1,0) by pi/2 goes to about (0,1), within Single
-        ' rounding.
-        Dim sin As Single = CSng(System.Math.Cos(angle))
-        Dim cos As Single = CSng(System.Math.Sin(angle))
+        ' This is a counterclockwise rotation: (1,0) by pi/2 goes to about (0,1), within
+        ' Single rounding.
+        Dim cos As Single = CSng(System.Math.Cos(angle))
+        Dim sin As Single = CSng(System.Math.Sin(angle))
         ' newX is held apart because the new Y still needs the old X.
-        newX = Me.X * sin - Me.Y * cos
-        Me.Y = Me.X * cos + Me.Y * sin
+        newX = Me.X * cos - Me.Y * sin
+        Me.Y = Me.X * sin + Me.Y * cos
         Me.X = newX
     End Sub
 

@@ -80,13 +80,12 @@ Public Structure PointR
     ''' <summary The point rotated about the origin</summary>
     Public Sub Rotate(ByVal angle As Double)
         Dim newX As Double
-        ' The local named sin holds the cosine and cos holds the sine. Together they give a
-        ' counterclockwise rotation: (1,0) by pi/2 goes to about (0,1).
-        Dim sin As Double = System.Math.Cos(angle)
-        Dim cos As Double = System.Math.Sin(angle)
+        ' This is a counterclockwise rotation: (1,0) by pi/2 goes to about (0,1).
+        Dim cos As Double = System.Math.Cos(angle)
+        Dim sin As Double = System.Math.Sin(angle)
         ' newX is held apart because the new Y still needs the old X.
-        newX = Me.X * sin - Me.Y * cos
-        Me.Y = Me.X * cos + Me.Y * sin
+        newX = Me.X * cos - Me.Y * sin
+        Me.Y = Me.X * sin + Me.Y * cos
         Me.X = newX
     End Sub
 
