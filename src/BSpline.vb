@@ -57,9 +57,7 @@ Partial Public Class BSpline
         Dim pt(points - 1) As PointR
         Dim i As Integer
         Dim bspline As BSplineIterator
-        Dim delta As Double
 
-        delta = (2 * Math.PI) / (points - 1)
         ' The iterator only sets itself up when Count >= 3, points >= 3 and Kvalue > 0. Otherwise
         ' every GetPoint call returns the default PointR.
         bspline = New BSplineIterator(Me, points)

@@ -44,9 +44,7 @@ Partial Public Class CubicSpline
         Dim pt(points - 1) As PointR
         Dim i As Integer
         Dim cubicSpline As CubicSplineIterator
-        Dim delta As Double
 
-        delta = (2 * Math.PI) / (points - 1)
         ' The iterator only sets itself up when Count >= 3 and points >= 3.
         cubicSpline = New CubicSplineIterator(Me, points)
         For i = 0 To points - 1
